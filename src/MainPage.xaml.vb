@@ -11,4 +11,19 @@ Partial Public NotInheritable Class MainPage
 
     Private _image As String
 
+    ''' <summary>
+    ''' 入力された場所を Bing Maps の Locations サービスで探し、地図の中心をそこに移します。
+    ''' </summary>
+    Private Async Sub OkButton_Click(sender As Object, e As RoutedEventArgs) Handles OkButton.Click
+        Dim url As String = Application.Current.Resources("LocationsUrl") & "?q=" & Uri.EscapeDataString(searchTextBox.Text) & "&o=xml&key=" & myMap.Credentials
+        Dim answer As XDocument = XDocument.Parse(Await New HttpClient().GetStringAsync(url))
+        Dim ns As XNamespace = "http://schemas.microsoft.com/search/local/ws/rest/v1"
+        Dim point As XElement = answer.Descendants(ns + "Location").Elements(ns + "Point").FirstOrDefault()
+        If point Is Nothing Then
+            Await New MessageDialog("場所が見つかりませんでした。").ShowAsync()
+        Else
+            myMap.SetView(New Location(point.Element(ns + "Latitude"), point.Element(ns + "Longitude")), 12)
+        End If
+    End Sub
+
 End Class

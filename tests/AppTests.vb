@@ -39,4 +39,12 @@ Public Class AppTests
     Sub SuspendingCompletesTheDeferral()
         Assert.Equal("Suspended", Run("suspend").Last())
     End Sub
+
+    <Fact>
+    Sub OkCentresTheMapOnThePlaceOrSaysNothingWasFound()
+        LocationsService.Server.Start()
+        Dim notFound = "MessageDialog: 場所が見つかりませんでした。"
+        Assert.Equal({"Window: MainPage", "Map: 43.06417, 141.34694, zoom 12", notFound, notFound},
+                     Run("type searchTextBox 札幌", "click OkButton", "type searchTextBox 那覇", "click OkButton", "type searchTextBox", "click OkButton"))
+    End Sub
 End Class

@@ -182,6 +182,19 @@ Namespace Windows.UI.Popups
     End Interface
 
     Public Delegate Sub UICommandInvokedHandler(command As IUICommand)
+
+    Public Class MessageDialog
+        Public Content As String
+
+        Public Sub New(content As String)
+            Me.Content = content
+        End Sub
+
+        Public Function ShowAsync() As Task
+            Console.WriteLine("MessageDialog: " & Content)
+            Return Task.CompletedTask
+        End Function
+    End Class
 End Namespace
 
 Namespace Windows.UI.ApplicationSettings
@@ -268,7 +281,20 @@ Namespace Windows.ApplicationModel.Activation
 End Namespace
 
 Namespace Bing.Maps
+    Public Class Location
+        Public Latitude, Longitude As Double
+
+        Public Sub New(latitude As Double, longitude As Double)
+            Me.Latitude = latitude
+            Me.Longitude = longitude
+        End Sub
+    End Class
+
     Public Class Map
         Public Property Credentials As String
+
+        Public Sub SetView(center As Location, zoomLevel As Double)
+            Console.WriteLine($"Map: {center.Latitude}, {center.Longitude}, zoom {zoomLevel}")
+        End Sub
     End Class
 End Namespace
