@@ -30,7 +30,7 @@ NotInheritable Partial Class App
         Dim rootFrame As Frame = DirectCast(Window.Current.Content, Frame)
         ' Runs on every launch, even when the window already has content, so the settings handler
         ' can be attached more than once.
-        SettinsgLoad()
+        SettingsLoad()
 
         ' ウィンドウに既にコンテンツが表示されている場合は、アプリケーションの初期化を繰り返さずに、
         ' ウィンドウがアクティブであることだけを確認してください
@@ -69,7 +69,7 @@ NotInheritable Partial Class App
         deferral.Complete()
     End Sub
 
-    Sub SettinsgLoad()
+    Sub SettingsLoad()
         Dim mySettingsPane As SettingsPane = SettingsPane.GetForCurrentView()
         AddHandler mySettingsPane.CommandsRequested, AddressOf onCommandsRequested
     End Sub
