@@ -126,7 +126,7 @@ NotInheritable Partial Class App
     End Sub
 
     Private Async Sub PrivacyPolicyShow()
-        Dim success As Boolean = Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://privacy.example/app/privacypolicy.htm"))
+        Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://privacy.example/app/privacypolicy.htm"))
     End Sub
 
 End Class
