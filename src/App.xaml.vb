@@ -18,7 +18,7 @@ NotInheritable Partial Class App
 
     Private Const SID_About As String = "About" ' 設定画面 このアプリについて
     Private Const SLB_About As String = "このアプリについて" ' 設定画面 このアプリについて
-    Private Const PRIVACY_ABOUT As String = "プライバシーポリシー"
+    Private Const PRIVACY_POLICY As String = "プライバシーポリシー"
 
     ''' <summary>
     ''' アプリケーションが通常の起動時に実行の準備ができたことを通知します。
@@ -85,7 +85,7 @@ NotInheritable Partial Class App
             args.Request.ApplicationCommands.Add(aboutCommand)
             Dim privacyCommand As SettingsCommand
             ' Shares the About handler; onSettingsCommand tells the two apart by Id.
-            privacyCommand = New SettingsCommand(PRIVACY_ABOUT, PRIVACY_ABOUT, aboutHandler)
+            privacyCommand = New SettingsCommand(PRIVACY_POLICY, PRIVACY_POLICY, aboutHandler)
             args.Request.ApplicationCommands.Add(privacyCommand)
         End If
     End Sub
@@ -99,7 +99,7 @@ NotInheritable Partial Class App
         Select Case cmd.Id.ToString
             Case SID_About
                 ShowAbout()
-            Case PRIVACY_ABOUT
+            Case PRIVACY_POLICY
                 PrivacyPolicyShow()
         End Select
     End Sub
