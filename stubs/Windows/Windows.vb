@@ -153,7 +153,6 @@ Namespace Windows.UI.Xaml.Controls
     End Class
 
     Public Class Button
-        Public Property Content As Object
         Public Event Click(sender As Object, e As RoutedEventArgs)
 
         Public Sub OnClick()
